@@ -18,4 +18,9 @@ Partial Public Class CLogHourAuditionExport
 
     End Function
 
+    ' One send in the pattern of the effect slots, switched off.
+    Private Function GetNode_SendComponents(ByVal index As Integer) As XElement
+        Return XElement.Parse("<SendComponents_" & index & "><SendComponent><isSendOn>0</isSendOn></SendComponent></SendComponents_" & index & ">")
+    End Function
+
 End Class

@@ -45,6 +45,43 @@ Partial Public Class CLogHourAuditionExport
     Public Event ExportProgress As ExportProgressEventHandler
     Public Event ExportComplete As ExportCompleteEventHandler
 
+    Public Sub New()
+        mSessionItems = New Queue(Of LogItemInfo)
+        mTrackColours = New Dictionary(Of LogItemTypes, Integer)
+    End Sub
+
+    ''' <summary>
+    ''' The track colour (iHue) of an item type. A type that has no colour reads
+    ''' DEFAULT_TRACK_COLOUR.
+    ''' </summary>
+    Default Public Property TrackColour(ByVal ItemType As LogItemTypes) As Integer
+        Get
+            If mTrackColours.ContainsKey(ItemType) Then Return mTrackColours(ItemType)
+            Return CInt(DEFAULT_TRACK_COLOUR)
+        End Get
+        Set(ByVal value As Integer)
+            mTrackColours(ItemType) = value
+        End Set
+    End Property
+
+    Public Property OutputFilePath As String
+        Get
+            Return mstrOutputFilePath
+        End Get
+        Set(ByVal value As String)
+            mstrOutputFilePath = value
+        End Set
+    End Property
+
+    Public Property AddEmptyTracks As Boolean
+        Get
+            Return mAddEmptyTracks
+        End Get
+        Set(ByVal value As Boolean)
+            mAddEmptyTracks = value
+        End Set
+    End Property
+
     ''' <summary>
     ''' Entry point for the export. Only AuditionVersion 3 is handled; any other value logs, raises
     ''' ExportComplete and returns UnsupportedAuditionVersion without touching the playout system.

@@ -16,12 +16,12 @@ Module modGlobals
         Dim ConnStrPart As String
 
         For Each ConnStrPart In arConnStrParts
-            If ConnStrPart.ToUpper.StartsWith("PROVIDER=") AndAlso IncludeProvider Then
-                resConnStr &= ConnStrPart & ";"
-            ElseIf ConnStrPart.ToUpper.StartsWith("INTEGRATEDSECURITY=") AndAlso IncludeIntegratedSecurity Then
-                resConnStr &= ConnStrPart & ";"
-            ElseIf ConnStrPart.ToUpper.StartsWith("DATABASECOMPATIBILITY=") AndAlso IncludeIntegratedSecurity Then
-                resConnStr &= ConnStrPart & ";"
+            If ConnStrPart.ToUpper.StartsWith("PROVIDER=") Then
+                If IncludeProvider Then resConnStr &= ConnStrPart & ";"
+            ElseIf ConnStrPart.ToUpper.StartsWith("INTEGRATEDSECURITY=") Then
+                If IncludeIntegratedSecurity Then resConnStr &= ConnStrPart & ";"
+            ElseIf ConnStrPart.ToUpper.StartsWith("DATABASECOMPATIBILITY=") Then
+                If IncludeDatabaseCompatibility Then resConnStr &= ConnStrPart & ";"
             Else
                 resConnStr &= ConnStrPart & ";"
             End If
