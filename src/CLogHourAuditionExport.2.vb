@@ -107,6 +107,7 @@ Partial Public Class CLogHourAuditionExport
                     ' it.
                     If .HDItem Is Nothing Then
                         strResult = "*** MISSING CART: " & .HDReference.ToString
+                        clsLogInfo.Titling = New System.Text.StringBuilder(strResult)
                     Else
 
                         ___PSDebug.Append("Found: (" & strResult & ")", DebugMode.Normal, DebugIndent.None)
