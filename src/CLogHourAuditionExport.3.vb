@@ -18,7 +18,7 @@ Partial Public Class CLogHourAuditionExport
 
         ' Checked after the advert rule, so a swept item's volume wins over the advert setting.
         If Track.Sweep AndAlso Not mclsAudioSettings.UsePlayerDucking Then
-            mfNormalVolumeMul = mclsAudioSettings.SweptAudioVolume
+            mfNormalVolumeMul = CSng((mclsAudioSettings.SweptAudioVolume / 100))
         End If
 
         If Track.FadeIn.Start > 0 AndAlso Track.FadeIn.Length <> 0 Then

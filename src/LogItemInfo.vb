@@ -1,5 +1,3 @@
-Option Explicit On
-
 ''' <summary>
 ''' One clip of the session as the layout places it. Frame values are sample positions at the
 ''' session's rate.

@@ -82,10 +82,10 @@ Public Class ExportTests
     End Sub
 
     <Theory>
-    <InlineData("QSWEEP_HOOK", 396900, 352800)>
-    <InlineData("QSWEEPMODE_PLAYNEXT", 507150, 352800)>
-    <InlineData("QSWEEP_NONE", 352800, 463050)>
-    Public Sub LinkThatFitsTheNextIntroIsLaidOverIt(ByVal SweeperMode As String, ByVal LinkOffset As Long, ByVal NextOffset As Long)
+    <InlineData("QSWEEP_HOOK", 396900, 352800, "0:0.7 132300:0.7")>
+    <InlineData("QSWEEPMODE_PLAYNEXT", 507150, 352800, "0:0.7 132300:0.7")>
+    <InlineData("QSWEEP_NONE", 352800, 463050, "0:0.8 132300:0.8")>
+    Public Sub LinkThatFitsTheNextIntroIsLaidOverIt(ByVal SweeperMode As String, ByVal LinkOffset As Long, ByVal NextOffset As Long, ByVal LinkEnvelope As String)
         Dim run As New ExportRun With {.Log = ExportRun.Cart(10, 10, "Extro=""8""") & ExportRun.Cart(11, 3, "Extro=""2.5""") &
             ExportRun.Cart(12, 20, "IntroStart=""1"" IntroLength=""5"" IntroEnd=""6""") &
             ExportRun.Item(1, "LOGTYPE_MUSIC", 10) & ExportRun.Item(2, "LOGTYPE_HOOK", 11) & ExportRun.Item(3, "LOGTYPE_MUSIC", 12)}
@@ -94,6 +94,8 @@ Public Class ExportTests
         Assert.Equal(ExportReturnCode.OK, run.Run())
 
         Assert.Equal({"0", CStr(LinkOffset), CStr(NextOffset)}, run.Values("dwOffset"))
+        ' A swept link plays at the swept volume, 70 percent, unless the player ducks.
+        Assert.Equal(LinkEnvelope, run.Envelope(1))
     End Sub
 
     ''' <summary>
