@@ -37,7 +37,7 @@ Public Class ExportTests
             Case "profile" : run.Profile = Nothing
             Case "database" : strDBName = "Missing"
             Case "hour" : strHour = "2026121515"
-            Case "format" : run.Log = ExportRun.Cart(10, 10, "AudioFileType=""psMIDI""").Replace("AudioFileType=""FormatWav""", "") & ExportRun.Item(1, "LOGTYPE_MUSIC", 10)
+            Case "format" : run.Log = ExportRun.Cart(10, 10).Replace("FormatWav", "psMIDI") & ExportRun.Item(1, "LOGTYPE_MUSIC", 10)
             Case "nosession" : run.Log = ExportRun.Item(1, "LOGTYPE_TEXTBLOCK")
             Case "output" : run.OutputFile = Path.Combine(run.Folder, "missing", "session.xml")
             Case "dbpath" : run.Profile &= " psDatabasePath=""Provider=SQLOLEDB;Data Source=server"""
