@@ -40,7 +40,7 @@ Partial Public Class CLogHourAuditionExport
         If mclsAudioSettings.UsePlayerDucking AndAlso Not PrevTrack Is Nothing AndAlso PrevTrack.Sweep Then
             ' Ducking is skipped when the intro lies wholly before the fade-in or wholly after the
             ' fade-out.
-            If Not ((Track.FadeIn.Length > 0 AndAlso Track.Intro.End < tmpFadeInStart) Or (Track.FadeOut.Length > 0 AndAlso Track.Intro.Start > tmpFadeOutEnd)) Then
+            If Not ((Track.FadeIn.Length > 0 AndAlso Track.Intro.End < tmpFadeInStart) Or (Track.FadeOut.Length > 0 AndAlso Track.Intro.Start > Track.FadeOut.End)) Then
 
                 If mclsLog.Settings.SweeperMode = psAudEng40.enQSWEEPMODE.QSWEEPMODE_PLAYNEXT Then
                     ' Voice plays with current item so can set the new volume from start of Audio
@@ -82,9 +82,9 @@ Partial Public Class CLogHourAuditionExport
                 Points.Add("END", New EnvPoint(tmpFadeOutEnd, 0))
             Else
                 ' The fade runs past the clip, so the end level is cut short along the fade slope.
-                ' For example, with a 0.8 multiplier, a fade of 2 * 44100 samples and 44100
-                ' samples left, the level is 0.8 - 44100/88200 = 0.3.
-                FadeinLevel = mfNormalVolumeMul - CSng(Track.FullAudioLength - FadeOutStart) / CSng(miAudioNormalFade * mSessionHertz)
+                ' For example, with a 0.8 multiplier, a fade of 4 * 44100 samples and 44100 of
+                ' them inside the clip, the level is 0.8 * (1 - 44100/176400) = 0.6.
+                FadeinLevel = mfNormalVolumeMul * (1 - CSng(Track.FullAudioLength - FadeOutStart) / CSng(tmpFadeOutEnd - FadeOutStart))
                 Points.Add("END", New EnvPoint(Track.FullAudioLength, FadeinLevel))
             End If
         Else
@@ -174,7 +174,7 @@ Partial Public Class CLogHourAuditionExport
 
         Dim ip As EnvPoint
         Dim DuckLineTop As New Line2D, DuckLineBot As New Line2D
-        Dim DuckVol As Single = mclsAudioSettings.DuckAudioVolume / mfNormalVolume
+        Dim DuckVol As Single = mclsAudioSettings.DuckAudioVolume / 100
         Dim NormVol As Single = mfNormalVolume / 100.0
 
         ' First intersect Points with the start fade in line

@@ -108,6 +108,7 @@ Public Class ExportTests
     <InlineData("", "EndType=""ITEM_FADE_QUICKFADE_10""", 352800, "0:0.8 286650:0.8 374850:0 441000:0")>
     <InlineData("HasAutoFade=""true"" AutoFadeStart=""6"" AutoFadeLength=""2"" ItemFlags=""LOGFLAG_DONT_FADE_OUT""", "", 352800, "0:0.8 441000:0.8")>
     <InlineData("HasFadeIn=""true"" FadeInStart=""1"" FadeInLength=""0.5""", "", 352800, "0:0 44100:0 66150:0.8 441000:0.8")>
+    <InlineData("HasAutoFade=""true"" AutoFadeStart=""9"" AutoFadeLength=""4""", "", 352800, "0:0.8 396900:0.8 441000:0.6")>
     Public Sub FadesDecideTheEnvelopeAndWhereTheNextItemStarts(ByVal ItemFades As String, ByVal CartEnd As String, ByVal NextOffset As Long, ByVal Envelope As String)
         Dim run As New ExportRun With {.Log = ExportRun.Cart(10, 10, "Extro=""8"" " & CartEnd) & ExportRun.Cart(11, 5) &
             ExportRun.Item(1, "LOGTYPE_MUSIC", 10, ItemFades) & ExportRun.Item(2, "LOGTYPE_CART", 11)}
@@ -132,17 +133,24 @@ Public Class ExportTests
         Assert.Equal(After, run.Envelope(2))
     End Sub
 
-    <Fact>
-    Public Sub PlayerDuckingDipsTheIntroUnderASweptLink()
+    ''' <summary>
+    ''' The intro of the song after the link is ducked to 40 percent; a fade-out later in the song
+    ''' keeps the dip, and a fade-in that crosses the dip's bottom meets it there.
+    ''' </summary>
+    <Theory>
+    <InlineData("", "154350:0.8 154351:0.4 264599:0.4 264600:0.8 882000:0.8")>
+    <InlineData("HasAutoFade=""true"" AutoFadeStart=""15"" AutoFadeLength=""2""", "154350:0.8 154351:0.4 264599:0.4 264600:0.8 661500:0.8 749700:0 882000:0")>
+    <InlineData("HasFadeIn=""true"" FadeInStart=""2"" FadeInLength=""5""", "0:0 88200:0 198450:0.4 264599:0.4 264600:0.64 308700:0.8 882000:0.8")>
+    Public Sub PlayerDuckingDipsTheIntroUnderASweptLink(ByVal ItemFades As String, ByVal Envelope As String)
         Dim run As New ExportRun With {.Log = ExportRun.Cart(10, 10, "Extro=""8""") & ExportRun.Cart(11, 3, "Extro=""2.5""") &
             ExportRun.Cart(12, 20, "IntroStart=""1"" IntroLength=""5"" IntroEnd=""6""") &
-            ExportRun.Item(1, "LOGTYPE_MUSIC", 10) & ExportRun.Item(2, "LOGTYPE_HOOK", 11) & ExportRun.Item(3, "LOGTYPE_MUSIC", 12)}
+            ExportRun.Item(1, "LOGTYPE_MUSIC", 10) & ExportRun.Item(2, "LOGTYPE_HOOK", 11) & ExportRun.Item(3, "LOGTYPE_MUSIC", 12, ItemFades)}
         run.Settings &= " SweeperMode=""QSWEEP_HOOK"""
         run.Profile &= " UsePlayerDucking=""true"""
 
         Assert.Equal(ExportReturnCode.OK, run.Run())
 
-        Assert.Equal("154350:0.8 154351:0.4 264599:0.4 264600:0.8 882000:0.8", run.Envelope(2))
+        Assert.Equal(Envelope, run.Envelope(2))
     End Sub
 
     ''' <summary>
