@@ -13,14 +13,17 @@ Public Class CCommandLineArgs
 
     Public Shared Function ContainsParameterisedSwitch(ByRef Switch As String) As Boolean
         If Not (Switch.StartsWith("/")) Then Switch = "/" & Switch
-        Return ContainsSwitch(Switch & "=")
+        For Each strTemp As String In My.Application.CommandLineArgs
+            If strTemp.ToUpper.StartsWith(Switch.ToUpper & "=") Then Return True
+        Next
+        Return False
     End Function
 
     Public Shared Function ToString() As String
         Dim sbTemp As New System.Text.StringBuilder("")
 
         For Each strTemp As String In My.Application.CommandLineArgs
-            sbTemp.Append("/").Append(strTemp).Append(" ")
+            sbTemp.Append(" ").Append(strTemp)
         Next
         If sbTemp.Length >= 1 Then
             Return sbTemp.ToString.Substring(1, sbTemp.Length - 1)

@@ -500,9 +500,9 @@ Partial Public Class CLogHourAuditionExport
 
         Artist = Artist1.Trim
 
-        ' String lengths are used as Booleans, so any nonzero length counts as True. Or combines
-        ' the two lengths bitwise, which is nonzero when either artist is present.
-        If Artist.Length AndAlso (Artist2.Trim.Length Or Artist3.Trim.Length) Then Artist &= ","
+        ' String lengths are used as Booleans, so any nonzero length counts as True. The comma
+        ' before the third artist is added below, so a blank second artist adds none here.
+        If Artist.Length AndAlso Artist2.Trim.Length Then Artist &= ","
         Artist &= Artist2.Trim
 
         If Artist.Trim.Length AndAlso Artist3.Trim.Length Then Artist &= ","
