@@ -142,8 +142,11 @@ Public Class ___PSDebug
             Case enDebugIndentType.psOutdent
                 ' Outdent and reset apply before this line is written, but indent applies after
                 ' it, so an indenting line stays at the outer level. The level never drops below
-                ' zero.
-                If Interlocked.Read(mIndentLevel) > 0 Then Interlocked.Decrement(mIndentLevel)
+                ' zero. CompareExchange tries again when another thread changed it meanwhile.
+                Dim lLevel As Long = Interlocked.Read(mIndentLevel)
+                Do While lLevel > 0 AndAlso Interlocked.CompareExchange(mIndentLevel, lLevel - 1, lLevel) <> lLevel
+                    lLevel = Interlocked.Read(mIndentLevel)
+                Loop
             Case enDebugIndentType.psResetIndent
                 Interlocked.Exchange(mIndentLevel, 0)
         End Select
@@ -161,6 +164,7 @@ Public Class ___PSDebug
             .Append(Message)
             .Append(vbCrLf)
         End With
+        thisProcess.Dispose()
 
         'Build the file path
         Dim sbFullPathTemp As New StringBuilder(mFilePath.ToString())

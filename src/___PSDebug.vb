@@ -104,14 +104,12 @@ Friend Class ___PSDebug
         ' nested one level deeper.
         Select Case indent
             Case DebugIndent.Outdent
-                Dim tempValue As Long = _IndentLevel
-                Dim tempVal2 As Long = Threading.Interlocked.Read(tempValue)
-                _IndentLevel = tempValue
+                Dim tempValue As Integer = _IndentLevel
                 ' The level is only decremented while above 0, so extra Exit calls cannot make it
-                ' negative.
-                If tempVal2 > 0 Then
-                    Threading.Interlocked.Decrement(_IndentLevel)
-                End If
+                ' negative. CompareExchange tries again when another thread changed it meanwhile.
+                Do While tempValue > 0 AndAlso Threading.Interlocked.CompareExchange(_IndentLevel, tempValue - 1, tempValue) <> tempValue
+                    tempValue = _IndentLevel
+                Loop
             Case DebugIndent.ResetIndent
                 Threading.Interlocked.Exchange(_IndentLevel, 0)
         End Select
@@ -126,6 +124,7 @@ Friend Class ___PSDebug
             .Append(vbCrLf)
 
         End With
+        currentProcess.Dispose()
 
         ' The result is like "C:\DebugFiles\App.Part.yyyyMMdd.log". The date is taken on each
         ' call, so a run that passes midnight moves to a new file.
