@@ -14,14 +14,11 @@ Partial Public Class CLogHourAuditionExport
     ''' item's neighbours in the queue.
     ''' </summary>
     Private Sub CreateAudioLayout(ByRef LogItems As psAudEng40.cLogItems)
-        Const FUNCTION_NAME As String = "CreateAudioLayout"
         Dim strResult As String = ""
         Dim clsItem As psAudEng40.cLogItem
         Dim bEmptyTrack As Boolean
         Dim bMovePosition As Boolean
         Dim clsLogInfo As LogItemInfo
-        Dim lStartPos As Int64
-        Dim iItemCount As Integer = 0
 
         ___PSDebug.Append("Start CreateAudioLayout", DebugMode.Normal, DebugIndent.Indent)
         ' Positions are relative to the first laid-out item, so the running position starts again
@@ -38,7 +35,6 @@ Partial Public Class CLogHourAuditionExport
                 RaiseEvent ExportProgress(Me, New ExportProgressEventArgs(2, 5, "Reading items in log", (iCol / LogItems.Count) * 100))
 
                 strResult = ""
-                lStartPos = mRunningPos
                 bMovePosition = True
                 bEmptyTrack = False
 

@@ -24,7 +24,6 @@ Partial Public Class CLogHourAuditionExport
                                                       logItem.Information(3))
 
         Dim hookItem As tyHDListItem
-        Dim strTitle As System.Text.StringBuilder = Nothing
 
         If hookCollection Is Nothing OrElse hookCollection.Count = 0 Then
             'If there are no hook items

@@ -1,24 +1,8 @@
-Imports PrinoVik.CProjectData.Auditions
 Imports System.Windows.Forms
-Imports PrinoVik.PublicEnums
 Imports System.Text.RegularExpressions
 Imports System.Runtime.InteropServices
 Imports System.Xml.Linq
-Imports PrinoVik.CProjectData
-Imports PrinoVik.CProjectData.ItemDetailsEvents
 Imports System.Math
-Imports PrinoVik.CEventUtils
-Imports PrinoVik.Intervals
-Imports PrinoVik.Cadence
-Imports PrinoVik.ChannelCollectionFuncs
-Imports PrinoVik.PublicStructs
-Imports PrinoVik.CProjectData.BoxCollectionFuncs
-Imports PrinoVik.XML.XML_Utils
-Imports PrinoVik.CBoxUtils
-Imports PrinoVik.CBoxMatrix
-Imports PrinoVik.CProjectData.OutputDevices
-Imports PrinoVik.CProjectData.OutputDevices.DeviceDataBase
-Imports PrinoVik.Common.DateTimeUtils
 
 Partial Public Class CLogHourAuditionExport
 
