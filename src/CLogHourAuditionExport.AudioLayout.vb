@@ -30,7 +30,7 @@ Partial Public Class CLogHourAuditionExport
 
         Dim iCol As Integer
         For iCol = 1 To LogItems.Count
-            If CType(LogItems.LogItem(iCol), psAudEng40.cLogItem).Itemstatus = enLogItemStatus.STATUS_CURRENTITEM Then
+            If LogItems.LogItem(iCol).Itemstatus = enLogItemStatus.STATUS_CURRENTITEM Then
                 ' VB "/" divides in floating point, so item 3 of 12 reports 25 percent.
                 RaiseEvent ExportProgress(Me, New ExportProgressEventArgs(2, 5, "Reading items in log", (iCol / LogItems.Count) * 100))
 
@@ -59,9 +59,9 @@ Partial Public Class CLogHourAuditionExport
                         Case psAudEng40.enLogItemTypes.LOGTYPE_SPOT
                             strResult = "AD: " & GetTrackTitle(clsItem.ItemTitle, clsItem.ArtistName(1), clsItem.ArtistName(2), clsItem.ArtistName(3))
                         Case psAudEng40.enLogItemTypes.LOGTYPE_MUSIC
-                            strResult = "SONG: " & GetTrackTitle(clsItem.ItemTitle.ToString, clsItem.ArtistName(1).ToString, clsItem.ArtistName(2).ToString, clsItem.ArtistName(3).ToString)
+                            strResult = "SONG: " & GetTrackTitle(clsItem.ItemTitle, clsItem.ArtistName(1), clsItem.ArtistName(2), clsItem.ArtistName(3))
                         Case psAudEng40.enLogItemTypes.LOGTYPE_VOICELINK
-                            strResult = "VOICE LINK: " & GetTrackTitle(clsItem.ItemTitle.ToString, clsItem.ArtistName(1).ToString, clsItem.ArtistName(2).ToString, clsItem.ArtistName(3).ToString)
+                            strResult = "VOICE LINK: " & GetTrackTitle(clsItem.ItemTitle, clsItem.ArtistName(1), clsItem.ArtistName(2), clsItem.ArtistName(3))
                         Case psAudEng40.enLogItemTypes.LOGTYPE_AUTOGEN
                             InsertAutoHook(clsItem)
                             GoTo NextItem
@@ -73,7 +73,7 @@ Partial Public Class CLogHourAuditionExport
                         Case psAudEng40.enLogItemTypes.LOGTYPE_TEXTBLOCK
                             GoTo NextItem
                         Case psAudEng40.enLogItemTypes.LOGTYPE_INCOMINGFEED, psAudEng40.enLogItemTypes.LOGTYPE_INCOMINGLIVEFEED
-                            strResult = "NEWS: " & GetTrackTitle(clsItem.ItemTitle.ToString, clsItem.ArtistName(1).ToString, clsItem.ArtistName(2).ToString, clsItem.ArtistName(3).ToString)
+                            strResult = "NEWS: " & GetTrackTitle(clsItem.ItemTitle, clsItem.ArtistName(1), clsItem.ArtistName(2), clsItem.ArtistName(3))
                         Case psAudEng40.enLogItemTypes.LOGTYPE_SECCOMMENT, psAudEng40.enLogItemTypes.LOGTYPE_LOGVARIABLE, psAudEng40.enLogItemTypes.LOGTYPE_PHONELINE
                             GoTo NextItem
                         Case psAudEng40.enLogItemTypes.LOGTYPE_NEXTTIME, psAudEng40.enLogItemTypes.LOGTYPE_NEXTVALIDATION, psAudEng40.enLogItemTypes.LOGTYPE_PROGRAM
@@ -102,7 +102,7 @@ Partial Public Class CLogHourAuditionExport
                     ' The item is still queued below, but the running position does not move for
                     ' it.
                     If .HDItem Is Nothing Then
-                        strResult = "*** MISSING CART: " & .HDReference.ToString
+                        strResult = "*** MISSING CART: " & .HDReference
                         clsLogInfo.Titling = New System.Text.StringBuilder(strResult)
                     Else
 
@@ -138,15 +138,15 @@ Partial Public Class CLogHourAuditionExport
                             'Read Fades
                             If .HasAutoFade Then
                                 clsLogInfo.HasFadeOut = True
-                                clsLogInfo.FadeOut.Start = CDbl(Val(.AutoFadeStart)) * mSessionHertz
-                                clsLogInfo.FadeOut.End = CDbl((Val(.AutoFadeStart) + Val(.AutoFadeLength)) * mSessionHertz)
+                                clsLogInfo.FadeOut.Start = Val(.AutoFadeStart) * mSessionHertz
+                                clsLogInfo.FadeOut.End = (Val(.AutoFadeStart) + Val(.AutoFadeLength)) * mSessionHertz
                             End If
                             ' This runs after the auto fade, so when both are set the early fade
                             ' wins.
                             If .HasEarlyFade Then
                                 clsLogInfo.HasFadeOut = True
-                                clsLogInfo.FadeOut.Start = CDbl(Val(.EarlyFadeStart)) * mSessionHertz
-                                clsLogInfo.FadeOut.End = CDbl((Val(.EarlyFadeStart) + Val(.EarlyFadeLength)) * mSessionHertz)
+                                clsLogInfo.FadeOut.Start = Val(.EarlyFadeStart) * mSessionHertz
+                                clsLogInfo.FadeOut.End = (Val(.EarlyFadeStart) + Val(.EarlyFadeLength)) * mSessionHertz
                             End If
 
                             ' --------------------------------------------------------------------------------------

@@ -1475,7 +1475,7 @@ Partial Public Class CLogHourAuditionExport
         ' temp refers to centry_SendComponents. If that element were not added before this point,
         ' ElementAtOrDefault would return Nothing and the first temp.Add would throw a
         ' NullReferenceException.
-        temp = CType(centry_AudioTrackInfo.Elements(myName_SendComponents).ElementAtOrDefault(0), XElement)
+        temp = centry_AudioTrackInfo.Elements(myName_SendComponents).ElementAtOrDefault(0)
 
         ' GetLowerBound and GetUpperBound give 0 and 15, so every entry of myIndex is used once,
         ' in array order.

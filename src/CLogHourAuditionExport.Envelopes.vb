@@ -5,9 +5,8 @@ Partial Public Class CLogHourAuditionExport
     Private Sub AddEnvelopePoints(ByRef Track As LogItemInfo, ByRef NextTrack As LogItemInfo, ByRef PrevTrack As LogItemInfo)
 
         Dim VoiceLinkFlag As Boolean
-        Dim tmpFadeInStart, tmpFadeOutEnd, FadeOutStart, FadeInEnd As Double
         Dim Points As New Dictionary(Of String, EnvPoint)
-        Dim FadeinLevel As Single
+        Dim FadeOutEndLevel As Single
         ' mfNormalVolume is a percentage, so 80 becomes a 0.8 multiplier.
         Dim mfNormalVolumeMul As Single = (mfNormalVolume / 100)
 
@@ -25,13 +24,9 @@ Partial Public Class CLogHourAuditionExport
             Points.Add("START", New EnvPoint(0, 0))
             Points.Add("FADEINSTART", New EnvPoint(Track.FadeIn.Start, 0))
             Points.Add("FADEINEND", New EnvPoint(Track.FadeIn.End, mfNormalVolumeMul))
-            tmpFadeInStart = Track.FadeIn.Start
-            FadeInEnd = Track.FadeIn.End
         ElseIf Track.FadeIn.Length <> 0 Then
             Points.Add("FADEINSTART", New EnvPoint(Track.FadeIn.Start, 0))
             Points.Add("FADEINEND", New EnvPoint(Track.FadeIn.End, mfNormalVolumeMul))
-            tmpFadeInStart = Track.FadeIn.Start
-            FadeInEnd = Track.FadeIn.End
         ElseIf (Track.Intro.Length = 0 Or Track.Intro.Start > 0) AndAlso Track.Extro.Start > 0 Then
             Points.Add("START", New EnvPoint(0, mfNormalVolumeMul))
         End If
@@ -40,7 +35,7 @@ Partial Public Class CLogHourAuditionExport
         If mclsAudioSettings.UsePlayerDucking AndAlso Not PrevTrack Is Nothing AndAlso PrevTrack.Sweep Then
             ' Ducking is skipped when the intro lies wholly before the fade-in or wholly after the
             ' fade-out.
-            If Not ((Track.FadeIn.Length > 0 AndAlso Track.Intro.End < tmpFadeInStart) Or (Track.FadeOut.Length > 0 AndAlso Track.Intro.Start > Track.FadeOut.End)) Then
+            If Not ((Track.FadeIn.Length > 0 AndAlso Track.Intro.End < Track.FadeIn.Start) Or (Track.FadeOut.Length > 0 AndAlso Track.Intro.Start > Track.FadeOut.End)) Then
 
                 If mclsLog.Settings.SweeperMode = psAudEng40.enQSWEEPMODE.QSWEEPMODE_PLAYNEXT Then
                     ' Voice plays with current item so can set the new volume from start of Audio
@@ -72,20 +67,18 @@ Partial Public Class CLogHourAuditionExport
         End If
 
         If Track.HasFadeOut Then
-            FadeOutStart = Track.FadeOut.Start
-            tmpFadeOutEnd = Track.FadeOut.End
             Points.Add("FADEOUTSTART", New EnvPoint(Track.FadeOut.Start, mfNormalVolumeMul))
-            If tmpFadeOutEnd < Track.FullAudioLength Then
-                Points.Add("FADEOUTEND", New EnvPoint(tmpFadeOutEnd, 0))
+            If Track.FadeOut.End < Track.FullAudioLength Then
+                Points.Add("FADEOUTEND", New EnvPoint(Track.FadeOut.End, 0))
                 Points.Add("END", New EnvPoint(Track.FullAudioLength, 0))
-            ElseIf tmpFadeOutEnd = Track.FullAudioLength Then
-                Points.Add("END", New EnvPoint(tmpFadeOutEnd, 0))
+            ElseIf Track.FadeOut.End = Track.FullAudioLength Then
+                Points.Add("END", New EnvPoint(Track.FadeOut.End, 0))
             Else
                 ' The fade runs past the clip, so the end level is cut short along the fade slope.
                 ' For example, with a 0.8 multiplier, a fade of 4 * 44100 samples and 44100 of
                 ' them inside the clip, the level is 0.8 * (1 - 44100/176400) = 0.6.
-                FadeinLevel = mfNormalVolumeMul * (1 - CSng(Track.FullAudioLength - FadeOutStart) / CSng(tmpFadeOutEnd - FadeOutStart))
-                Points.Add("END", New EnvPoint(Track.FullAudioLength, FadeinLevel))
+                FadeOutEndLevel = mfNormalVolumeMul * (1 - CSng(Track.FullAudioLength - Track.FadeOut.Start) / CSng(Track.FadeOut.End - Track.FadeOut.Start))
+                Points.Add("END", New EnvPoint(Track.FullAudioLength, FadeOutEndLevel))
             End If
         Else
             Points.Add("END", New EnvPoint(Track.FullAudioLength, mfNormalVolumeMul))

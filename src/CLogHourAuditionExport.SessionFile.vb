@@ -21,7 +21,7 @@ Partial Public Class CLogHourAuditionExport
         'Parse each unique track (most Audition sessions will likely have 2 tracks)
         Dim track As LogItemInfo
         Dim lngX As Integer
-        Dim WaveFormInfoElem As XElement, BlockEnvUnity As XElement
+        Dim WaveFormInfoElem As XElement, BlockEnvelopesElem As XElement
         Dim WaveBlockInfoElem As XElement, CommonBlockInfoElem As XElement
         Dim TrackInfoElem As XElement, AudioTracksElement As XElement
         Dim EntityInfElem As XElement
@@ -109,7 +109,7 @@ Partial Public Class CLogHourAuditionExport
 
         '*** Section root elements ***
         WaveFormInfoElem = New XElement(EntityInfoWaveElementName) : WaveFormInfoElem.Add("")
-        BlockEnvUnity = New XElement(BlockEnvelopesElementName) : BlockEnvUnity.Add("")
+        BlockEnvelopesElem = New XElement(BlockEnvelopesElementName) : BlockEnvelopesElem.Add("")
         WaveBlockInfoElem = New XElement(WaveBlockInfoElementName) : WaveBlockInfoElem.Add("")
         CommonBlockInfoElem = New XElement(CommonBlockInfoElementName) : CommonBlockInfoElem.Add("")
         TrackInfoElem = New XElement(TracksInfoElementName) : TrackInfoElem.Add("")
@@ -254,7 +254,7 @@ Partial Public Class CLogHourAuditionExport
             blockEnvGroupInfoElem.Add(New XElement(rightMostSampleInEnvelope, track.EndFrame - 1))
             blockElement.Add(blockEnvGroupInfoElem)
 
-            BlockEnvUnity.Add(blockElement)
+            BlockEnvelopesElem.Add(blockElement)
 
             '*** EntityInfo_Wave_X block ***
             blockElement = XElement.Parse("<EntityInfo_Wave_" & currentBlock & "></EntityInfo_Wave_" & currentBlock & ">")
@@ -351,7 +351,7 @@ Partial Public Class CLogHourAuditionExport
         ' Sections are added in alphabetical order of element name, from BlockEnvelopes through
         ' WaveBlockInfo.
         With sessionNode
-            .Add(BlockEnvUnity) 'Put BlockEnvelopes
+            .Add(BlockEnvelopesElem) 'Put BlockEnvelopes
             .Add(CommonBlockInfoElem)
             .Add(WaveFormInfoElem)
             .Add(GetNode_MetronomeInfo())

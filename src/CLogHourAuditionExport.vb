@@ -142,7 +142,7 @@ Partial Public Class CLogHourAuditionExport
         Dim xmlString As String
 
         Dim ns As XNamespace = ""
-        Dim audiotionSession As XName = ns.GetName("AuditionSession")
+        Dim auditionSession As XName = ns.GetName("AuditionSession")
 
         Dim m As String
 
@@ -378,7 +378,7 @@ Partial Public Class CLogHourAuditionExport
 
         End If
 
-        xmlToExport = New XElement(name:=audiotionSession)
+        xmlToExport = New XElement(name:=auditionSession)
         ' Adding empty text stops the root from serialising as a self-closing element, so it is
         ' written with separate open and close tags.
         xmlToExport.Add("")

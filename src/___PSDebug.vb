@@ -7,7 +7,7 @@ Friend Class ___PSDebug
 
     Shared _CustomFilePart As String
     Const INDENT_SIZE As Integer = 4
-    Const MAX_INDENT_SPACES As Integer = 25
+    Const MAX_INDENT_LEVEL As Integer = 25
     Private Shared _FilePath As StringBuilder = New StringBuilder("")
     Private Shared _IndentLevel As Integer = 0
     Private Shared _DebugEnabled As Boolean = False
@@ -37,7 +37,7 @@ Friend Class ___PSDebug
             ElseIf (Not reg Is Nothing) Then
                 ' A missing DebugMode value reads as 0, which leaves debugging off.
                 _DebugMode = Val(reg.GetValue("DebugMode", 0))
-                _DebugEnabled = _DebugMode > 0
+                _DebugEnabled = _DebugMode > DebugMode.Off
             End If
 
             If _DebugEnabled = True Then
@@ -53,7 +53,7 @@ Friend Class ___PSDebug
                 If Not _FilePath.ToString.EndsWith("\") Then _FilePath.Append("\")
             End If
 
-            If _DebugMode > 0 Then
+            If _DebugMode > DebugMode.Off Then
                 If Directory.Exists(_FilePath.ToString) = False Then
                     ' If the folder cannot be created, debugging is switched off entirely, so
                     ' Append never tries to write.
@@ -149,7 +149,7 @@ Friend Class ___PSDebug
 
         If indent = DebugIndent.Indent Then Threading.Interlocked.Increment(_IndentLevel)
         ' Nesting deeper than 25 levels wraps the indent back to 0 instead of growing further.
-        If _IndentLevel > MAX_INDENT_SPACES Then _IndentLevel = 0
+        If _IndentLevel > MAX_INDENT_LEVEL Then _IndentLevel = 0
     End Sub
 
     Public Overloads Shared Sub EnterMethod()
