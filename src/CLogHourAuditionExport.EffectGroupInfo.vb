@@ -12,7 +12,6 @@ Partial Public Class CLogHourAuditionExport
         ' Builds a constant tree. There is no input, so every call returns the same content and
         ' nothing here depends on empty or missing data.
         Dim ns As XNamespace = XNamespace.Get("")
-        Dim nName As XName = ns.GetName("AudioEffectComponentGroupInfo")
         ' The content comes from embedded expressions, in this order: the input gain component,
         ' the output gain component, the group's own parameter list, and then the group's
         ' componentType, initialDelay, isBypass and isSerial fields. Children are written in the

@@ -40,19 +40,19 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                 Dim XEle_AudCompInfo_EQ As New XElement("AudioComponentInfo_EQ")
                 With XEle_AudCompInfo_EQ
 
-                    Dim XEle_AudPramList As New XElement("AudioParamsList")
-                    With XEle_AudPramList
+                    Dim XEle_AudParamList As New XElement("AudioParamsList")
+                    With XEle_AudParamList
 
-                        Dim XEle_AudPramList_0 As New XElement("AudioParamsList_0")
-                        With XEle_AudPramList_0
+                        Dim XEle_AudParamList_0 As New XElement("AudioParamsList_0")
+                        With XEle_AudParamList_0
 
                             ' Every parameter block has the same shape: an EnvelopeInfo with a
                             ' single point at dwAt 0, followed by bIsAutomatable, bSafeDuringWrite
                             ' and parameterValueForRendering. In every parameter here, the point's
                             ' value and parameterValueForRendering hold identical text, so a
                             ' changed default must be written in both places.
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -110,22 +110,22 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "0."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_0 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_0 "
 
-                        .Add((XEle_AudPramList_0))
+                        .Add((XEle_AudParamList_0))
 
-                        Dim XEle_AudPramList_1 As New XElement("AudioParamsList_1")
-                        With XEle_AudPramList_1
+                        Dim XEle_AudParamList_1 As New XElement("AudioParamsList_1")
+                        With XEle_AudParamList_1
 
                             ' The same local names are declared again in each sibling With block.
                             ' This compiles because every With ... End With is its own block
                             ' scope. Moving one of these Dims out to the shared scope would clash
                             ' with the others.
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -175,20 +175,20 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "160."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_1 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_1 "
 
-                        .Add((XEle_AudPramList_1))
+                        .Add((XEle_AudParamList_1))
 
                         ' Index 10 follows index 1 because of string ordering. By index this is
                         ' Band 3 Q, which comes after Band 3 Gain at index 9.
-                        Dim XEle_AudPramList_10 As New XElement("AudioParamsList_10")
-                        With XEle_AudPramList_10
+                        Dim XEle_AudParamList_10 As New XElement("AudioParamsList_10")
+                        With XEle_AudParamList_10
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -238,19 +238,19 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "1."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_10 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_10 "
 
-                        .Add((XEle_AudPramList_10))
+                        .Add((XEle_AudParamList_10))
 
                         ' Index 11, the last EQ parameter, is written before index 2.
-                        Dim XEle_AudPramList_11 As New XElement("AudioParamsList_11")
-                        With XEle_AudPramList_11
+                        Dim XEle_AudParamList_11 As New XElement("AudioParamsList_11")
+                        With XEle_AudParamList_11
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -300,20 +300,20 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "0."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_11 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_11 "
 
-                        .Add((XEle_AudPramList_11))
+                        .Add((XEle_AudParamList_11))
 
                         ' Index 2 follows 11 in string order; it is Band 1 Gain, the second band 1
                         ' parameter.
-                        Dim XEle_AudPramList_2 As New XElement("AudioParamsList_2")
-                        With XEle_AudPramList_2
+                        Dim XEle_AudParamList_2 As New XElement("AudioParamsList_2")
+                        With XEle_AudParamList_2
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -363,18 +363,18 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "0."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_2 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_2 "
 
-                        .Add((XEle_AudPramList_2))
+                        .Add((XEle_AudParamList_2))
 
-                        Dim XEle_AudPramList_3 As New XElement("AudioParamsList_3")
-                        With XEle_AudPramList_3
+                        Dim XEle_AudParamList_3 As New XElement("AudioParamsList_3")
+                        With XEle_AudParamList_3
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -424,18 +424,18 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "1."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_3 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_3 "
 
-                        .Add((XEle_AudPramList_3))
+                        .Add((XEle_AudParamList_3))
 
-                        Dim XEle_AudPramList_4 As New XElement("AudioParamsList_4")
-                        With XEle_AudPramList_4
+                        Dim XEle_AudParamList_4 As New XElement("AudioParamsList_4")
+                        With XEle_AudParamList_4
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -485,18 +485,18 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "0."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_4 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_4 "
 
-                        .Add((XEle_AudPramList_4))
+                        .Add((XEle_AudParamList_4))
 
-                        Dim XEle_AudPramList_5 As New XElement("AudioParamsList_5")
-                        With XEle_AudPramList_5
+                        Dim XEle_AudParamList_5 As New XElement("AudioParamsList_5")
+                        With XEle_AudParamList_5
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -546,18 +546,18 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "2500."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_5 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_5 "
 
-                        .Add((XEle_AudPramList_5))
+                        .Add((XEle_AudParamList_5))
 
-                        Dim XEle_AudPramList_6 As New XElement("AudioParamsList_6")
-                        With XEle_AudPramList_6
+                        Dim XEle_AudParamList_6 As New XElement("AudioParamsList_6")
+                        With XEle_AudParamList_6
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -607,18 +607,18 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "0."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_6 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_6 "
 
-                        .Add((XEle_AudPramList_6))
+                        .Add((XEle_AudParamList_6))
 
-                        Dim XEle_AudPramList_7 As New XElement("AudioParamsList_7")
-                        With XEle_AudPramList_7
+                        Dim XEle_AudParamList_7 As New XElement("AudioParamsList_7")
+                        With XEle_AudParamList_7
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -674,18 +674,18 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "0.33000001311302185"))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_7 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_7 "
 
-                        .Add((XEle_AudPramList_7))
+                        .Add((XEle_AudParamList_7))
 
-                        Dim XEle_AudPramList_8 As New XElement("AudioParamsList_8")
-                        With XEle_AudPramList_8
+                        Dim XEle_AudParamList_8 As New XElement("AudioParamsList_8")
+                        With XEle_AudParamList_8
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -735,18 +735,18 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "7000."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_8 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_8 "
 
-                        .Add((XEle_AudPramList_8))
+                        .Add((XEle_AudParamList_8))
 
-                        Dim XEle_AudPramList_9 As New XElement("AudioParamsList_9")
-                        With XEle_AudPramList_9
+                        Dim XEle_AudParamList_9 As New XElement("AudioParamsList_9")
+                        With XEle_AudParamList_9
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -796,15 +796,15 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "0."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_9 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_9 "
 
-                        .Add((XEle_AudPramList_9))
-                    End With 'End of Local Variable " XEle_AudPramList "
+                        .Add((XEle_AudParamList_9))
+                    End With 'End of Local Variable " XEle_AudParamList "
 
-                    .Add((XEle_AudPramList))
+                    .Add((XEle_AudParamList))
 
 
                     ' componentType differs per component: 5 here, 1 for the fader, 0 for the
@@ -824,14 +824,14 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                 Dim XEle_AudCompInfo_Fader As New XElement("AudioComponentInfo_Fader")
                 With XEle_AudCompInfo_Fader
 
-                    Dim XEle_AudPramList As New XElement("AudioParamsList")
-                    With XEle_AudPramList
+                    Dim XEle_AudParamList As New XElement("AudioParamsList")
+                    With XEle_AudParamList
 
-                        Dim XEle_AudPramList_0 As New XElement("AudioParamsList_0")
-                        With XEle_AudPramList_0
+                        Dim XEle_AudParamList_0 As New XElement("AudioParamsList_0")
+                        With XEle_AudParamList_0
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -883,15 +883,15 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "1."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_0 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_0 "
 
-                        .Add((XEle_AudPramList_0))
-                    End With 'End of Local Variable " XEle_AudPramList "
+                        .Add((XEle_AudParamList_0))
+                    End With 'End of Local Variable " XEle_AudParamList "
 
-                    .Add((XEle_AudPramList))
+                    .Add((XEle_AudParamList))
 
 
                     .Add(New XElement("componentType", "1"))
@@ -908,14 +908,14 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                 Dim XEle_AudCompInfo_Input As New XElement("AudioComponentInfo_Input")
                 With XEle_AudCompInfo_Input
 
-                    Dim XEle_AudPramList As New XElement("AudioParamsList")
-                    With XEle_AudPramList
+                    Dim XEle_AudParamList As New XElement("AudioParamsList")
+                    With XEle_AudParamList
 
-                        Dim XEle_AudPramList_0 As New XElement("AudioParamsList_0")
-                        With XEle_AudPramList_0
+                        Dim XEle_AudParamList_0 As New XElement("AudioParamsList_0")
+                        With XEle_AudParamList_0
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -965,18 +965,18 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "1."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_0 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_0 "
 
-                        .Add((XEle_AudPramList_0))
+                        .Add((XEle_AudParamList_0))
 
-                        Dim XEle_AudPramList_1 As New XElement("AudioParamsList_1")
-                        With XEle_AudPramList_1
+                        Dim XEle_AudParamList_1 As New XElement("AudioParamsList_1")
+                        With XEle_AudParamList_1
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -1028,15 +1028,15 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "0."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_1 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_1 "
 
-                        .Add((XEle_AudPramList_1))
-                    End With 'End of Local Variable " XEle_AudPramList "
+                        .Add((XEle_AudParamList_1))
+                    End With 'End of Local Variable " XEle_AudParamList "
 
-                    .Add((XEle_AudPramList))
+                    .Add((XEle_AudParamList))
 
 
                     .Add(New XElement("componentType", "0"))
@@ -1053,14 +1053,14 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                 Dim XEle_AudCompInfo_Mute As New XElement("AudioComponentInfo_Mute")
                 With XEle_AudCompInfo_Mute
 
-                    Dim XEle_AudPramList As New XElement("AudioParamsList")
-                    With XEle_AudPramList
+                    Dim XEle_AudParamList As New XElement("AudioParamsList")
+                    With XEle_AudParamList
 
-                        Dim XEle_AudPramList_0 As New XElement("AudioParamsList_0")
-                        With XEle_AudPramList_0
+                        Dim XEle_AudParamList_0 As New XElement("AudioParamsList_0")
+                        With XEle_AudParamList_0
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -1112,18 +1112,18 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "0."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_0 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_0 "
 
-                        .Add((XEle_AudPramList_0))
+                        .Add((XEle_AudParamList_0))
 
-                        Dim XEle_AudPramList_1 As New XElement("AudioParamsList_1")
-                        With XEle_AudPramList_1
+                        Dim XEle_AudParamList_1 As New XElement("AudioParamsList_1")
+                        With XEle_AudParamList_1
 
-                            Dim XEle_AudPramInfo As New XElement("AudioParamInfo")
-                            With XEle_AudPramInfo
+                            Dim XEle_AudParamInfo As New XElement("AudioParamInfo")
+                            With XEle_AudParamInfo
 
 
                                 Dim XEle_EnvInfo As New XElement("EnvelopeInfo")
@@ -1173,15 +1173,15 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
                                 .Add(New XElement("parameterValueForRendering", "0."))
 
 
-                            End With 'End of Local Variable " XEle_AudPramInfo "
+                            End With 'End of Local Variable " XEle_AudParamInfo "
 
-                            .Add((XEle_AudPramInfo))
-                        End With 'End of Local Variable " XEle_AudPramList_1 "
+                            .Add((XEle_AudParamInfo))
+                        End With 'End of Local Variable " XEle_AudParamList_1 "
 
-                        .Add((XEle_AudPramList_1))
-                    End With 'End of Local Variable " XEle_AudPramList "
+                        .Add((XEle_AudParamList_1))
+                    End With 'End of Local Variable " XEle_AudParamList "
 
-                    .Add((XEle_AudPramList))
+                    .Add((XEle_AudParamList))
 
 
                     .Add(New XElement("componentType", "6"))
@@ -1541,7 +1541,7 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
 
             ' Refers to the SendComponents element already inside AudioTrackInfo, so adding to it
             ' fills the tree in place.
-            Dim XEle_SendComponentsA As XElement
+            Dim XEle_SendComponents As XElement
             ' The send indices 0 to 15 are listed in string order rather than numeric order, so 10
             ' to 15 come between 1 and 2. The EffectSlots_ and AudioParamsList_ suffixes above use
             ' the same order, so every numbered child list is sorted by its name as text. Each of
@@ -1553,14 +1553,14 @@ ByRef id As Int32, ByRef szTitle As String) As XElement
             ' Add in the loop would then throw. The empty SendComponents element added near the
             ' end of AudioTrackInfo guarantees exactly one match. That element must stay, and
             ' renaming it means changing this lookup too.
-            XEle_SendComponentsA = XEle_AudTrackInfo.Elements("SendComponents").ElementAtOrDefault(0)
+            XEle_SendComponents = XEle_AudTrackInfo.Elements("SendComponents").ElementAtOrDefault(0)
 
             ' GetLowerBound and GetUpperBound give 0 and 15 here, so the loop runs 16 times. Each
             ' pass appends one send in array order to whatever SendComponents already holds.
             For n As Integer = SendCompInfOrder.GetLowerBound(0) To SendCompInfOrder.GetUpperBound(0)
                 ' The argument is the array entry, not the loop counter, so the send added on pass
                 ' n gets index SendCompInfOrder(n); on pass 2 that is 10.
-                XEle_SendComponentsA.Add(GetNode_SendComponents(SendCompInfOrder(n)))
+                XEle_SendComponents.Add(GetNode_SendComponents(SendCompInfOrder(n)))
             Next
 
 
